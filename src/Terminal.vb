@@ -75,6 +75,7 @@ Public Class Terminal
 
         Dim sheetList As New List(Of String)(commandList.getSheetNames())
         sheetList.Remove("FuncsWithoutQMark")
+        FillFuncsWithoutQMark()
 
         cmbCategory.DataSource = sheetList
 
@@ -330,9 +331,8 @@ Public Class Terminal
 		' New String on a Nothing array gives an empty string, so an empty entry is treated the
 		' same as a cancel.
 		If New String(userInput) <> New String(CType(Nothing, Char())) Then 'only if success, replace octothorpe
-			'extend array to hold the user input
-			ReDim Preserve charArray(toReplace.Count + userInput.Length)
-			userInput.CopyTo(charArray, firstOctPos) 'copy user input into special command char array
+			'the user input takes the place of the octothorpe, and the rest of the command follows it
+			charArray = (toReplace.Substring(0, firstOctPos) & New String(userInput) & toReplace.Substring(firstOctPos + 1)).ToCharArray
 		Else
 			Return Nothing
 		End If
@@ -713,6 +713,9 @@ Public Class Terminal
     End Sub
 
     Private Sub btnConfigureConnection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfigureConnection.Click
+        If cmbDevice.SelectedIndex > -1 AndAlso TypeOf DeviceList(cmbDevice.SelectedIndex) Is GPIBDevice Then
+            ConfigGPIB.showConfigDialog(DeviceList(cmbDevice.SelectedIndex).Port) 'board index is used when connect() opens the port again
+        End If
         configConnection()
     End Sub
     Private Sub configConnection()
