@@ -28,10 +28,11 @@ Public Class ConfigGPIB
             Try
 
 
-                ' CInt throws on empty, non-numeric or out-of-range text, and the empty catch then
-                ' keeps the old board index.
+                ' CInt throws on empty, non-numeric or out-of-range text; the old board index is
+                ' then kept and the error shown.
                 tempModifiedDevice.board = CInt(tbBoardIndex.Text)
             Catch ex As Exception
+                MsgBox(ex.Message)
 
             End Try
 

@@ -73,13 +73,15 @@ Public Class Terminal
             MsgBox(ex.Message)
         End Try
 
-        Dim sheetList As New List(Of String)(commandList.getSheetNames())
-        sheetList.Remove("FuncsWithoutQMark")
-        FillFuncsWithoutQMark()
+        If commandList IsNot Nothing Then
+            Dim sheetList As New List(Of String)(commandList.getSheetNames())
+            sheetList.Remove("FuncsWithoutQMark")
+            FillFuncsWithoutQMark()
 
-        cmbCategory.DataSource = sheetList
+            cmbCategory.DataSource = sheetList
 
-        populateCategoryDgv(1)
+            populateCategoryDgv(1)
+        End If
         AddLastCommand("")
     End Sub
 
@@ -258,7 +260,7 @@ Public Class Terminal
     End Sub
 
     Private Sub dgvCommands_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCommands.CellDoubleClick
-        If e.ColumnIndex = 0 Then 'code column selected
+        If e.ColumnIndex = 0 AndAlso e.RowIndex > -1 Then 'code column selected
             ' TrimEnd with an empty array trims trailing white space. An empty code cell leaves no
             ' last character, and the index below throws.
             Dim formattedCmnd As String = dgvCommands.Item(e.ColumnIndex, e.RowIndex).Value.ToString.TrimEnd(New Char() {})
@@ -443,7 +445,7 @@ Public Class Terminal
 				formattedCmnd = Replace(formattedCmnd, ">", "") 'remove prompt
 				' A reply is read when the command contains '?' or is listed in
 				' _funcsWithoutQMark; otherwise the command is only written.
-				If formattedCmnd.Contains("?") OrElse _funcsWithoutQMark.Contains(formattedCmnd) Then
+				If formattedCmnd.Contains("?") OrElse _funcsWithoutQMark.Contains(formattedCmnd.TrimEnd(CChar(vbLf))) Then
 					_responseExpected = True
 				Else
 					_responseExpected = False
@@ -633,8 +635,10 @@ Public Class Terminal
             cmbDevice.Refresh()
             activeDevice = DeviceList(selectedIndex)
             connect()
-            lbStatus.ForeColor = Color.Green
-            lbStatus.Text = "Connected to " & DeviceList(selectedIndex).Name
+            If activeDevice.Port.Open Then
+                lbStatus.ForeColor = Color.Green
+                lbStatus.Text = "Connected to " & DeviceList(selectedIndex).Name
+            End If
         Else
             lbStatus.ForeColor = Color.Red
             lbStatus.Text = "No devices found"

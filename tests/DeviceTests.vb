@@ -30,6 +30,31 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
+    Public Sub DetectDevicesShowsTheErrorWhenTheInstrumentFoundCannotBeOpened()
+        ' An instrument that answers the "*IDN?" of the detection and is gone before connect.
+        Environment.SetEnvironmentVariable("XNTERMINAL_GPIB", $"0:22={GpibBoard0}")
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, GpibBoard0)
+        listener.Start()
+        Dim once As Task = Task.Run(Sub()
+                                        Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
+                                            listener.Stop()
+                                            Dim stream As IO.Stream = client.GetStream()
+                                            Dim reader As New IO.StreamReader(stream)
+                                            reader.ReadLine()
+                                            Dim reply As Byte() = Text.Encoding.ASCII.GetBytes("Test,Once" & vbLf)
+                                            stream.Write(reply, 0, reply.Length)
+                                        End Using
+                                    End Sub)
+        Dim term As Terminal = StartTerminal()
+        term.btnDetectDevices.PerformClick()
+        once.Wait()
+
+        Assert.Equal("Test,Once on GPIB 22", term.cmbDevice.SelectedItem)
+        Assert.Equal(Color.Red, term.lbStatus.ForeColor)
+        Assert.Equal("Error opening connection", term.lbStatus.Text)
+    End Sub
+
+    <Fact>
     Public Sub ChoosingAnotherEntryClosesThePortBeforeAndConnectsTheNewOne()
         Dim term As Terminal = StartBench()
         Dim before As Device = term.DeviceList(term.cmbDevice.SelectedIndex)

@@ -121,7 +121,7 @@ Public Class DialogTests
         term.btnConfigureConnection.PerformClick()
         Assert.Equal("Test,GPIB1", Send(term, "*IDN?"))
 
-        Answer(SetBoard("one"))
+        Answer(SetBoard("one"), Sub(message) message.Close())
         term.btnConfigureConnection.PerformClick()
         Assert.Equal(1, DirectCast(term.DeviceList(term.cmbDevice.SelectedIndex).Port, GPIBIO).board)
         Assert.Equal("Test,GPIB1", Send(term, "*IDN?"))

@@ -16,6 +16,27 @@ Public Class TerminalTests
     End Sub
 
     <Fact>
+    Public Sub AnUnreadableCommandListIsShownAndTheConsoleStillStarts()
+        Dim list As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Cybevel\Terminal\CommandList.xlsx"
+        IO.File.WriteAllText(list, "")
+        Try
+            Dim shown As Form = Nothing
+            Answer(Sub(message)
+                       shown = message
+                       message.Close()
+                   End Sub)
+            Dim term As Terminal = XNTerminal.My.MyProject.Forms.Terminal
+            term.Show()
+
+            Assert.NotNull(shown)
+            Assert.True(term.Visible)
+            Assert.Empty(term.cmbCategory.Items)
+        Finally
+            IO.File.Delete(list)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ChoosingACategoryFillsTheGridWithItsCodesAndDescriptions()
         Dim term As Terminal = StartTerminal()
         term.cmbCategory.SelectedItem = "Measure"
@@ -51,6 +72,9 @@ Public Class TerminalTests
         Dim term As Terminal = StartBench()
         Assert.Equal("Sent", Send(term, "*RST"))
         ' MEAS is listed there, so its reply is read; the stand-in gives none.
+        Assert.Equal("Failed", Send(term, "MEAS"))
+        ' Ethernet and USB get a line feed after the command; it is still found on the sheet.
+        Choose(term, "Test,USB on USB ")
         Assert.Equal("Failed", Send(term, "MEAS"))
     End Sub
 End Class
