@@ -30,14 +30,16 @@ Public Class ConfigSerial
         cmbStopBits.SelectedItem = port.StopBits.ToString
 
         If Me.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            ' As in ConfigGPIB, text that is not a number keeps the old value.
+            ' As in ConfigGPIB, text that is not a number keeps the old value and the error is shown.
             Try
                 port.BaudRate = CInt(tbBaudRate.Text)
             Catch ex As Exception
+                MsgBox(ex.Message)
             End Try
             Try
                 port.DataBits = CInt(tbDataBits.Text)
             Catch ex As Exception
+                MsgBox(ex.Message)
             End Try
             port.Parity = CType([Enum].Parse(GetType(Parity), cmbParity.Text), Parity)
             port.StopBits = CType([Enum].Parse(GetType(StopBits), cmbStopBits.Text), StopBits)
