@@ -1,11 +1,7 @@
 Imports CommunicationsLib
-Imports System.ComponentModel
-Imports System.Threading
 Imports ExcelLib
 Imports System.IO.Ports
-Imports System.IO
 Imports System.Reflection
-Imports System.Runtime.CompilerServices
 Imports System.Collections.Generic
 Imports System.Linq
 Imports CommunicationsLib.PortInterface
@@ -59,10 +55,8 @@ Public Class Terminal
     Private _lastCmnds As New List(Of String)
     Private _lastCmndIndex As Integer
 	Private commandList As Excel
-	Private lastCommand As String = ""
 
     Private Sub Terminal_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim documentFolder As String = Path.GetDirectoryName(Application.ExecutablePath)
         Me.Icon = My.Resources.console
         sideState = State.None '+1 on click
         toggleControls()
@@ -128,7 +122,6 @@ Public Class Terminal
     End Sub
 
     Private Sub tbConsole_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tbConsole.KeyDown
-        Dim lastLine As String = tbConsole.Text
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
 
@@ -236,7 +229,6 @@ Public Class Terminal
         Dim tempCommand As String = ""
 
         Dim rowIndex As Integer = 1
-        Dim columnIndex As Integer = 1
 
         dgvCommands.Rows.Clear()
         dgvCommands.Refresh()
@@ -249,7 +241,6 @@ Public Class Terminal
                 Dim newIndex As Integer = dgvCommands.Rows.Add()
                 dgvCommands.Item(0, newIndex).Value = tempCommand 'code cell
                 dgvCommands.Item(1, newIndex).Value = commandList.getCellValue(rowIndex, 2) 'description cell
-                columnIndex += 1
             End If
             rowIndex += 1
         End While
@@ -279,7 +270,6 @@ Public Class Terminal
                         tbConsole.AppendText(newCmnd)
                         sendCommand()
                         tbConsole.Focus()
-                        tbConsole.Focus()
                     Else Return
                     End If
                 ElseIf formattedCmnd.Contains("filename") OrElse formattedCmnd.Contains("date") OrElse formattedCmnd.Contains("sensitivity") Then
@@ -287,7 +277,6 @@ Public Class Terminal
                     If newCmnd <> Nothing Then
                         tbConsole.AppendText(newCmnd)
                         sendCommand()
-                        tbConsole.Focus()
                         tbConsole.Focus()
                     Else Return
                     End If
@@ -325,14 +314,11 @@ Public Class Terminal
 		Dim firstOctPos As Integer = toReplace.IndexOf("#")
 		Dim charArray As Char() = toReplace.ToCharArray
 
-		'replace the character at the octothorpe with an empty character
-		charArray(firstOctPos) = vbNullChar
-
 		Dim userInput As Char() = ValueEntry.getUserInput(toReplace.Substring(0, firstOctPos))
 
 		' New String on a Nothing array gives an empty string, so an empty entry is treated the
 		' same as a cancel.
-		If New String(userInput) <> New String(CType(Nothing, Char())) Then 'only if success, replace octothorpe
+		If New String(userInput) <> "" Then 'only if success, replace octothorpe
 			'the user input takes the place of the octothorpe, and the rest of the command follows it
 			charArray = (toReplace.Substring(0, firstOctPos) & New String(userInput) & toReplace.Substring(firstOctPos + 1)).ToCharArray
 		Else
@@ -340,7 +326,7 @@ Public Class Terminal
 		End If
 
 		ValueEntry.clearValues()
-		Return replaceOctothorpesWithUserInput(String.Join("", New String() {New String(charArray)}))
+		Return replaceOctothorpesWithUserInput(New String(charArray))
 
 	End Function
 
@@ -424,11 +410,9 @@ Public Class Terminal
 
 	Private Sub sendCommand()
 		Dim response As String = ""
-		Dim formattedCmnd As String = ""
 		' Only the console's last line is sent. A line that is just ">>" means nothing was typed
 		' and is ignored.
-		Dim lastLine As String = tbConsole.Lines(tbConsole.Lines.Length - 1)
-		formattedCmnd = lastLine
+		Dim formattedCmnd As String = tbConsole.Lines(tbConsole.Lines.Length - 1)
 
 		If formattedCmnd <> ">>" Then
 			tbConsole.ReadOnly = True
