@@ -86,14 +86,14 @@ Public Class Terminal
     ''' </summary>
     Private Sub AddLastCommand(ByVal cmd As String)
         _lastCmnds.Add(cmd)
-        Dim tempAddressList = _lastCmnds.ToList() 'duplicate
+        Dim tempCommandList = _lastCmnds.ToList() 'duplicate
         For Each command As String In _lastCmnds  'remove empty commands and starting commands
             If command = String.Empty OrElse command = ">>" Then
-                tempAddressList.Remove(command)
+                tempCommandList.Remove(command)
             End If
         Next
-        tempAddressList.Add(">>") 'add default command
-        _lastCmnds = tempAddressList
+        tempCommandList.Add(">>") 'add default command
+        _lastCmnds = tempCommandList
     End Sub
 
     ''' <summary>
@@ -547,15 +547,15 @@ Public Class Terminal
                 'do nothing
             Else
                 For i As Integer = 0 To deviceArr.Length - 1
-                    Dim test As New GPIBDevice(deviceArr(i))
-                    test.Initialize()
-                    If Not String.IsNullOrEmpty(test.Name) Then
-                        DeviceNames.Add(test.Name & " on GPIB " & test.Port.Address)
-                        DeviceList.Add(DirectCast(test, Device))
+                    Dim newDevice As New GPIBDevice(deviceArr(i))
+                    newDevice.Initialize()
+                    If Not String.IsNullOrEmpty(newDevice.Name) Then
+                        DeviceNames.Add(newDevice.Name & " on GPIB " & newDevice.Port.Address)
+                        DeviceList.Add(DirectCast(newDevice, Device))
                     Else
                         ' Unidentified GPIB devices are released and not listed.
-                        test.Release()
-                        test = Nothing
+                        newDevice.Release()
+                        newDevice = Nothing
                     End If
                 Next
             End If
@@ -577,25 +577,25 @@ Public Class Terminal
                 'do nothing
             Else
                 For i As Integer = 0 To deviceArr.Length - 1
-                    Dim devices As New USBDevice(deviceArr(i))
+                    Dim newDevice As New USBDevice(deviceArr(i))
                     isInList = False
 
                     ' A USB address already listed by an earlier bus is skipped and released, so
                     ' the same instrument does not appear twice.
                     For Each device As Device In DeviceList 'don't add if already in list
-                        If device.Port.Address = devices.Port.Address Then
+                        If device.Port.Address = newDevice.Port.Address Then
                             isInList = True
                             Exit For
                         End If
                     Next
-                    devices.Initialize()
+                    newDevice.Initialize()
 
-                    If Not String.IsNullOrEmpty(devices.Name) And Not (isInList) Then
-                        DeviceNames.Add(devices.Name & " on USB ")
-                        DeviceList.Add(DirectCast(devices, Device))
+                    If Not String.IsNullOrEmpty(newDevice.Name) And Not (isInList) Then
+                        DeviceNames.Add(newDevice.Name & " on USB ")
+                        DeviceList.Add(DirectCast(newDevice, Device))
                     Else
-                        devices.Release()
-                        devices = Nothing
+                        newDevice.Release()
+                        newDevice = Nothing
                     End If
                 Next
             End If
