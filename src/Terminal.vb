@@ -523,10 +523,10 @@ Public Class Terminal
                     ser.Initialize()
                     If Not String.IsNullOrEmpty(ser.Name) Then
                         DeviceNames.Add(ser.Name & " on " & ser.Port.Address)
-                        DeviceList.Add(DirectCast(ser, Device))
+                        DeviceList.Add(ser)
                     Else
                         DeviceNames.Add("Unknown device  " & ser.Port.Address)
-                        DeviceList.Add(DirectCast(ser, Device))
+                        DeviceList.Add(ser)
                     End If
                 Next
             End If
@@ -551,7 +551,7 @@ Public Class Terminal
                     newDevice.Initialize()
                     If Not String.IsNullOrEmpty(newDevice.Name) Then
                         DeviceNames.Add(newDevice.Name & " on GPIB " & newDevice.Port.Address)
-                        DeviceList.Add(DirectCast(newDevice, Device))
+                        DeviceList.Add(newDevice)
                     Else
                         ' Unidentified GPIB devices are released and not listed.
                         newDevice.Release()
@@ -592,7 +592,7 @@ Public Class Terminal
 
                     If Not String.IsNullOrEmpty(newDevice.Name) And Not (isInList) Then
                         DeviceNames.Add(newDevice.Name & " on USB ")
-                        DeviceList.Add(DirectCast(newDevice, Device))
+                        DeviceList.Add(newDevice)
                     Else
                         newDevice.Release()
                         newDevice = Nothing
@@ -653,7 +653,7 @@ Public Class Terminal
         Else
             If TypeOf activeDevice Is GPIBDevice Then
                 Try
-                    DirectCast(activeDevice, GPIBDevice).Port.Open = True
+                    activeDevice.Port.Open = True
                 Catch ex As Exception
                     lbStatus.ForeColor = Color.Red
                     lbStatus.Text = "Error opening connection"
@@ -661,7 +661,7 @@ Public Class Terminal
 
             ElseIf TypeOf activeDevice Is COMDevice Then
                 Try
-                    DirectCast(activeDevice, COMDevice).Port.Open = True
+                    activeDevice.Port.Open = True
                 Catch ex As Exception
                     lbStatus.ForeColor = Color.Red
                     lbStatus.Text = "Error opening connection"
@@ -669,8 +669,8 @@ Public Class Terminal
 
             ElseIf TypeOf activeDevice Is USBDevice Then
                 Try
-                    If Not DirectCast(activeDevice, USBDevice).Port.Open Then
-                        DirectCast(activeDevice, USBDevice).Port.Open = True
+                    If Not activeDevice.Port.Open Then
+                        activeDevice.Port.Open = True
                     End If
                 Catch ex As Exception
                     lbStatus.ForeColor = Color.Red
@@ -679,7 +679,7 @@ Public Class Terminal
 
             ElseIf TypeOf activeDevice Is EthernetDevice Then
                 Try
-                    DirectCast(activeDevice, EthernetDevice).Port.Open = True
+                    activeDevice.Port.Open = True
                 Catch ex As Exception
                     lbStatus.ForeColor = Color.Red
                     lbStatus.Text = "Error opening connection"
