@@ -399,13 +399,13 @@ Public Class Terminal
 	''' port types are only closed and reopened.
 	''' </summary>
 	Private Sub ChangeTimeout(ByVal device As Device, ByVal timeout As Integer)
-		activeDevice.Port.Open = False
-		If TypeOf activeDevice.Port Is USB Then
-			DirectCast(activeDevice.Port, USB).Timeout = timeout
-		ElseIf TypeOf activeDevice.Port Is Ethernet Then
-			DirectCast(activeDevice.Port, Ethernet).ReadTimeout = timeout
+		device.Port.Open = False
+		If TypeOf device.Port Is USB Then
+			DirectCast(device.Port, USB).Timeout = timeout
+		ElseIf TypeOf device.Port Is Ethernet Then
+			DirectCast(device.Port, Ethernet).ReadTimeout = timeout
 		End If
-		activeDevice.Port.Open = True
+		device.Port.Open = True
 	End Sub
 
 	Private Sub sendCommand()
