@@ -312,7 +312,7 @@ Public Class Terminal
         End If
         If toReplace Is Nothing OrElse Not (toReplace.Contains("#")) Then Return toReplace
 		Dim firstOctPos As Integer = toReplace.IndexOf("#")
-		Dim charArray As Char() = toReplace.ToCharArray
+		Dim charArray As Char()
 
 		Dim userInput As Char() = ValueEntry.getUserInput(toReplace.Substring(0, firstOctPos))
 
